@@ -85,7 +85,7 @@ Public Class Einstellungen
 
             ' The form closes only after every value is written. If a write throws, the earlier
             ' values stay saved and the form stays open.
-            Me.Dispose()
+            Me.Close()
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

@@ -11,14 +11,14 @@ Public Class Login
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         user = tfUser.Text
         passwort = tfPasswort.Text
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub Login_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnCancel.Click
-        Me.Dispose()
+        Me.Close()
     End Sub
 
     Private Sub tfPasswort_KeyDown(sender As Object, e As KeyEventArgs) Handles tfPasswort.KeyDown
@@ -26,7 +26,7 @@ Public Class Login
         If e.KeyValue = "13" Then
             user = tfUser.Text
             passwort = tfPasswort.Text
-            Me.Dispose()
+            Me.Close()
         End If
     End Sub
 End Class

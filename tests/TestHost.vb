@@ -33,7 +33,7 @@ Friend Module TestHost
     End Function
 
     Friend Function Mail(ByVal name As String) As MailItem
-        Return OutlookHost.ReadMail(Path.Combine(Path.GetDirectoryName(GetType(TestHost).Assembly.Location), "mails", name))
+        Return OutlookHost.ReadMail(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "mails", name))
     End Function
 
     Friend Sub SelectMails(ParamArray mails As MailItem())
@@ -83,7 +83,7 @@ Friend Class Dialogs
     End Function
 
     Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
-        For Each form As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+        For Each form As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
             If TypeOf form Is Login Then
                 Find(form, "tfUser").Text = User
                 Find(form, "tfPasswort").Text = Password

@@ -157,6 +157,7 @@ End Class
 
 Public Module TicketServerProgram
     Public Sub Main(ByVal args As String())
+        Console.OutputEncoding = New UTF8Encoding(False)
         Dim server As New TicketServer(args(0), args.Skip(1))
         server.Start()
         Console.WriteLine("Ticket-Server hört auf " & args(0))
