@@ -39,8 +39,14 @@ Public Class SendTests
         Using New Dialogs()
             SelectMails(answer)
             Ribbon.AddProcessAction(Nothing)
+            SelectMails(Mail("screenshot.eml"))
+            Ribbon.AddProcessAction(Nothing)
         End Using
         With Server.Records.Last()
+            Assert.Equal({"Vorgang", "a.schulz@kunde.example.com", "protokoll.txt", "cid:fehler.png@01DB0000"},
+                         { .Kind, .address, .attachments.Single().name, .embeddedImages.Single().cid})
+        End With
+        With Server.Records(Server.Records.Count - 2)
             Assert.Equal({"Vorgang", "AW: Drucker druckt nicht", "k.meier@kunde.example.com", "Karl Meier", Nothing},
                          { .Kind, .subject, .address, .contactPerson, .customer})
             Dim header As String = "Mail von Support vom " & CStr(answer.CreationTime) & vbCrLf
