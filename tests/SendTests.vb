@@ -56,7 +56,7 @@ Public Class SendTests
 
     <Fact>
     Public Sub FirstStartAsksForUrlAndLoginThenSends()
-        Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\SCORE", False)
+        StoreSettings()
         Dim before As Integer = Server.Records.Count
         Using dialogs As New Dialogs With {.OnSettings = Sub(form)
                                                              Dialogs.Find(form, "tfURL").Text = Url
