@@ -98,6 +98,7 @@ Public Class Einstellungen
         My.Computer.Registry.SetValue("HKEY_CURRENT_USER\SOFTWARE\SCORE", "URL", tfURL.Text)
         Dim loginForm As New Login()
         loginForm.ShowDialog()
+        loginForm.Dispose()
         Dim API As New cAPI()
         API.password = Login.passwort
         API.username = Login.user

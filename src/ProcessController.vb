@@ -73,8 +73,8 @@ Public Class ProcessController
 
                 Dim attMail As New cAttachment
                 Dim datenbereinigung As String = ""
-                ' The file name is the current time with ':', '.' and spaces removed.
-                datenbereinigung = Replace(Replace(Replace(Now.ToString, ":", ""), ".", ""), " ", "")
+                ' The file name is the current time with ':', '.', spaces and '/' removed.
+                datenbereinigung = Replace(Replace(Replace(Replace(Now.ToString, ":", ""), ".", ""), " ", ""), "/", "")
 
                 ' Saved in MSG format so the whole message is attached and can be read back as
                 ' Base64.
@@ -83,6 +83,7 @@ Public Class ProcessController
                 attMail.mimeType = ToolsController.GetMimeType(MyTempDir + datenbereinigung + ".msg")
                 attMail.name = objMail.Subject & ".msg"
                 Attachments_.Add(attMail)
+                System.IO.File.Delete(MyTempDir + datenbereinigung + ".msg")
 
 
             End If
@@ -100,7 +101,10 @@ Public Class ProcessController
             Dim img As New cEmbeddedImage
             objAtt = mailAtt
             'Prüfen, ob Ein Bild in der Mail ist und versuchen die contentID zu setzen
-            cidTemp = mailAtt.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
+            Try
+                cidTemp = mailAtt.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
+            Catch ex As Exception
+            End Try
             ' Throws for names that leave the temp directory, which aborts the whole call.
             Dim tempFile As String = TempFilePath(MyTempDir, objAtt.FileName)
             objAtt.SaveAsFile(tempFile)

@@ -63,6 +63,7 @@ Public Class Ribbon1
         If url = "" Then
             Dim settings As New Einstellungen
             settings.ShowDialog()
+            settings.Dispose()
             url = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("URL").ToString()
         End If
         'check token
@@ -70,6 +71,7 @@ Public Class Ribbon1
             'login needed
             Dim myLogin As Login = New Login
             myLogin.ShowDialog()
+            myLogin.Dispose()
             Dim newLogin As New cAPI
             newLogin.password = Login.passwort
             newLogin.username = Login.user
@@ -127,8 +129,8 @@ Public Class Ribbon1
                     Dim ser As New System.Web.Script.Serialization.JavaScriptSerializer()
                     Dim createdTicket As cURL = ser.Deserialize(Of cURL)(senden)
                     'Starte Ticket Link
-                    url = createdTicket.URL
-                    System.Diagnostics.Process.Start(url)
+                    Dim ticketURL As String = createdTicket.URL
+                    System.Diagnostics.Process.Start(ticketURL)
                 Else
                     MsgBox("Fehlerhafte Eingabe")
                 End If

@@ -50,12 +50,13 @@ Public Class TicketController
         Try
             If Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMAnfuegen").ToString.ToUpper = "TRUE" Then
                 Dim ticketAttachment As New cAttachment
-                Dim fileName = Replace(Replace(Replace(Now().ToString(), ":", ""), ".", ""), " ", "")
+                Dim fileName = Replace(Replace(Replace(Replace(Now().ToString(), ":", ""), ".", ""), " ", ""), "/", "")
                 objMail.SaveAs(Path & fileName & ".msg", Outlook.OlSaveAsType.olMSG)
                 ticketAttachment.content = ToolsController.ConvertFileToBase64((Path & fileName & ".msg").ToString)
                 ticketAttachment.mimeType = ToolsController.GetMimeType((Path & fileName & ".msg").ToString)
                 ticketAttachment.name = objMail.Subject + ".msg"
                 ticketAttachments.Add(ticketAttachment)
+                File.Delete(Path & fileName & ".msg")
             End If
         Catch ex As Exception
         End Try
@@ -67,7 +68,10 @@ Public Class TicketController
             Dim ticketEmbeddedImage As New cEmbeddedImage
             With objAttachement
                 'Prüfen ob Anhang inline ist
-                mailAttachmentID = objAttachement.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
+                Try
+                    mailAttachmentID = objAttachement.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
+                Catch ex As Exception
+                End Try
                 .SaveAsFile(Path & .FileName)
                 'Wenn Inline Grafik auch im Kommentar enthalten und MailID wenn vorhanden
                 If newTicket.comment.Contains(mailAttachmentID) And Not mailAttachmentID = "" Then

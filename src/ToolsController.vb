@@ -179,7 +179,7 @@ Public Class ToolsController
         Dim source As String = Regex.Replace(html, "<html(.*\n)*</head>", "")
         'CssStyles löschen
         'Unerwünschte Steuerungszeichen löschen
-        Dim temp As String = html
+        Dim temp As String = source
 
         temp = Regex.Replace(temp, "<style(.|\n)*?</style>", "")
         temp = Regex.Replace(temp, "BLOCKQUOTE(.|\n)*?}", "")

@@ -99,7 +99,7 @@ Public Module OutlookHost
                     part.Content.DecodeTo(data)
                     Dim attachment As New Attachment With {.FileName = If(part.FileName, part.ContentId),
                                                            .Type = OlAttachmentType.olByValue, .Data = data.ToArray()}
-                    attachment.PropertyAccessor.ContentId = If(part.ContentId, "")
+                    attachment.PropertyAccessor.ContentId = part.ContentId
                     mail.Attachments.Add(attachment)
                 End Using
             End If

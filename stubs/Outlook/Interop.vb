@@ -97,11 +97,12 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Class PropertyAccessor
         Friend Const ContentIdTag As String = "http://schemas.microsoft.com/mapi/proptag/0x3712001F"
-        Friend ContentId As String = ""
+        ''' <summary>Nothing when the attachment has no content id: then, as in Outlook, GetProperty throws.</summary>
+        Friend ContentId As String
 
         Public Function GetProperty(ByVal SchemaName As String) As Object
-            If SchemaName = ContentIdTag Then Return ContentId
-            Throw New ArgumentException("Unbekannte Eigenschaft: " & SchemaName)
+            If SchemaName = ContentIdTag AndAlso ContentId IsNot Nothing Then Return ContentId
+            Throw New System.Runtime.InteropServices.COMException("Die Eigenschaft """ & SchemaName & """ ist unbekannt oder kann nicht gefunden werden.", &H8004010F)
         End Function
     End Class
 
