@@ -34,18 +34,17 @@ Public Class Ribbon1
     Sub AddActions(ByVal Art As String)
         Dim url As String = ""
         Dim token As String = ""
-        Dim debugLog As String = ""
         Dim ablaufdatum As DateTime
         Dim senden As String = ""
         Dim ssl As Boolean
-        Dim eigenschaft_CertError As String
+        Dim eigenschaft_SSL As String
         'Get Regeditir Settings
         Try
             url = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("URL").ToString()
             token = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("Token").ToString()
             ablaufdatum = CDate(Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("Ablaufdatum").ToString())
-            eigenschaft_CertError = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("SSL").ToString()
-            If eigenschaft_CertError.ToString().ToUpper = "TRUE" Then
+            eigenschaft_SSL = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("SSL").ToString()
+            If eigenschaft_SSL.ToUpper = "TRUE" Then
                 ssl = True
             Else
                 ssl = False
@@ -120,8 +119,8 @@ Public Class Ribbon1
                     'send the request in SCORE online
                     senden = sendWebRequest(url + "tickets/add.json", ticket, ssl)
                 ElseIf Art = "Process" Then
-                    Dim ticket As cAddProcess = ProcessController.ProcessAdd(objMail, token)
-                    senden = sendWebRequest(url + "processes/add.json", ticket, ssl)
+                    Dim newProcess As cAddProcess = ProcessController.ProcessAdd(objMail, token)
+                    senden = sendWebRequest(url + "processes/add.json", newProcess, ssl)
 
                 End If
                 'redirect in the web browser
@@ -160,22 +159,21 @@ Public Class Ribbon1
         'Set Properties of the Webrequest
         http.Method = "POST"
         http.KeepAlive = False
-        Dim bytsa As Byte() = System.Text.Encoding.UTF8.GetBytes(jsonString)
+        Dim requestBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(jsonString)
         http.ContentType = "application/json"
-        http.ContentLength = bytsa.Length
-        'это работу медленных сетей
-        http.ReadWriteTimeout = bytsa.Length + 1000 * 10
+        http.ContentLength = requestBytes.Length
+        'for slow networks
+        http.ReadWriteTimeout = requestBytes.Length + 1000 * 10
         Dim rStream As Stream = http.GetRequestStream()
-        rStream.Write(bytsa, 0, bytsa.Length)
+        rStream.Write(requestBytes, 0, requestBytes.Length)
         rStream.Close()
         Try
             If ssl = True Then
-                Dim SSLCert As New X509Certificate
-                SSLCert = GetSSLCertificate(url)
+                Dim SSLCert As X509Certificate = GetSSLCertificate(url)
                 http.ClientCertificates.Add(SSLCert)
             End If
 
-            'это для работа медленных сетей
+            'for slow networks
             http.Timeout = 1000000000
             'Wait and read Response
             Dim myHttpWebResponse As WebResponse = http.GetResponse()
@@ -250,24 +248,20 @@ Public Class Ribbon1
         Dim values As Dictionary(Of String, Object) = ser.Deserialize(Of Dictionary(Of String, Object))(json)
 
         'Advanced Solution (Object Convert)
-        Dim test As Object = ser.DeserializeObject(json)
-        Dim values2 As Dictionary(Of String, Object) = test
+        Dim values2 As Dictionary(Of String, Object) = ser.DeserializeObject(json)
         Return values2
     End Function
 
     Public Function GetImageQuametec(ByVal control As Microsoft.Office.Core.IRibbonControl) As Image
-        Dim image = My.Resources.favicon
-        Return image.ToBitmap
+        Return My.Resources.favicon.ToBitmap
     End Function
 
     Public Function GetImageTicket(ByVal control As Microsoft.Office.Core.IRibbonControl) As Image
-        Dim image = My.Resources.ap_icon_tag_blue_add
-        Return image
+        Return My.Resources.ap_icon_tag_blue_add
     End Function
 
     Public Function GetImageProcess(ByVal control As Microsoft.Office.Core.IRibbonControl) As Image
-        Dim image = My.Resources.ap_icon_database_add
-        Return image
+        Return My.Resources.ap_icon_database_add
     End Function
 
     Public Sub showSettings(ByVal control As Microsoft.Office.Core.IRibbonControl)
@@ -279,7 +273,7 @@ Public Class Ribbon1
         Dim eigenschaft_ModVertrieb As String
         Dim ModVertrieb As Boolean = False
         eigenschaft_ModVertrieb = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("ModVertrieb").ToString()
-        If eigenschaft_ModVertrieb.ToString().ToUpper = "TRUE" Then
+        If eigenschaft_ModVertrieb.ToUpper = "TRUE" Then
             ModVertrieb = True
         Else
             ModVertrieb = False
