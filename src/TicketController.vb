@@ -39,7 +39,7 @@ Public Class TicketController
         End Try
 
         'Pfad zur mail
-        Dim Path As String = System.IO.Path.GetTempPath
+        Dim tempPath As String = System.IO.Path.GetTempPath
         'create a new attachment object & Embedded Image object
         Dim ticketAttachments As New List(Of cAttachment)
         Dim ticketembeddedImages As New List(Of cEmbeddedImage)
@@ -51,18 +51,17 @@ Public Class TicketController
             If Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMAnfuegen").ToString.ToUpper = "TRUE" Then
                 Dim ticketAttachment As New cAttachment
                 Dim fileName = Replace(Replace(Replace(Replace(Now().ToString(), ":", ""), ".", ""), " ", ""), "/", "")
-                objMail.SaveAs(Path & fileName & ".msg", Outlook.OlSaveAsType.olMSG)
-                ticketAttachment.content = ToolsController.ConvertFileToBase64((Path & fileName & ".msg").ToString)
-                ticketAttachment.mimeType = ToolsController.GetMimeType((Path & fileName & ".msg").ToString)
+                objMail.SaveAs(tempPath & fileName & ".msg", Outlook.OlSaveAsType.olMSG)
+                ticketAttachment.content = ToolsController.ConvertFileToBase64(tempPath & fileName & ".msg")
+                ticketAttachment.mimeType = ToolsController.GetMimeType(tempPath & fileName & ".msg")
                 ticketAttachment.name = objMail.Subject + ".msg"
                 ticketAttachments.Add(ticketAttachment)
-                File.Delete(Path & fileName & ".msg")
+                File.Delete(tempPath & fileName & ".msg")
             End If
         Catch ex As Exception
         End Try
         'add attachments
         For Each objAttachement As Outlook.Attachment In objMail.Attachments
-            Dim attype = objAttachement.Type
             mailAttachmentID = ""
             Dim ticketAttachment As New cAttachment
             Dim ticketEmbeddedImage As New cEmbeddedImage
@@ -72,22 +71,22 @@ Public Class TicketController
                     mailAttachmentID = objAttachement.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
                 Catch ex As Exception
                 End Try
-                .SaveAsFile(Path & .FileName)
+                .SaveAsFile(tempPath & .FileName)
                 'Wenn Inline Grafik auch im Kommentar enthalten und MailID wenn vorhanden
                 If newTicket.comment.Contains(mailAttachmentID) And Not mailAttachmentID = "" Then
                     ticketEmbeddedImage.cid = "cid:" & mailAttachmentID
-                    ticketEmbeddedImage.content = ToolsController.ConvertFileToBase64((Path & .FileName).ToString)
+                    ticketEmbeddedImage.content = ToolsController.ConvertFileToBase64(tempPath & .FileName)
                     ticketEmbeddedImage.mimeType = ToolsController.GetMimeType(.FileName)
                     ticketembeddedImages.Add(ticketEmbeddedImage)
                 Else
-                    ticketAttachment.content = ToolsController.ConvertFileToBase64((Path & .FileName).ToString)
+                    ticketAttachment.content = ToolsController.ConvertFileToBase64(tempPath & .FileName)
                     ticketAttachment.mimeType = ToolsController.GetMimeType(.FileName)
                     ticketAttachment.name = .FileName
                     ticketAttachments.Add(ticketAttachment)
                 End If
                 'lösche die gespeicherten Anhänge wieder auf der Festplatte
                 Try
-                    File.Delete(Path + .FileName)
+                    File.Delete(tempPath + .FileName)
                 Catch ex As Exception
                 End Try
             End With

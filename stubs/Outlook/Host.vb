@@ -97,8 +97,7 @@ Public Module OutlookHost
             If part.IsAttachment OrElse part.ContentId IsNot Nothing Then
                 Using data As New MemoryStream()
                     part.Content.DecodeTo(data)
-                    Dim attachment As New Attachment With {.FileName = If(part.FileName, part.ContentId),
-                                                           .Type = OlAttachmentType.olByValue, .Data = data.ToArray()}
+                    Dim attachment As New Attachment With {.FileName = If(part.FileName, part.ContentId), .Data = data.ToArray()}
                     attachment.PropertyAccessor.ContentId = part.ContentId
                     mail.Attachments.Add(attachment)
                 End Using

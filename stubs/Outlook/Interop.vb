@@ -16,10 +16,6 @@ Namespace Microsoft.Office.Interop.Outlook
         olMSG
     End Enum
 
-    Public Enum OlAttachmentType
-        olByValue
-    End Enum
-
     Public Class Application
         Private ReadOnly explorer As New Explorer()
 
@@ -86,7 +82,6 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Class Attachment
         Public Property FileName As String
-        Public Property Type As OlAttachmentType
         Public ReadOnly Property PropertyAccessor As New PropertyAccessor()
         Friend Property Data As Byte()
 
