@@ -14,8 +14,8 @@ Public Class ProcessController
                                       token As String) As cAddProcess
 
         Dim res As New cAddProcess
-        Dim Attachments_ As List(Of cAttachment)
-        Dim embeddedImages_ As List(Of cEmbeddedImage)
+        Dim processAttachments As List(Of cAttachment)
+        Dim processEmbeddedImages As List(Of cEmbeddedImage)
         Dim cidTemp As String = ""
         '***** Kopfzeile Mailtext einfügen *****
         If Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMHeaderVorgang").ToString.ToUpper = "TRUE" Then
@@ -61,10 +61,9 @@ Public Class ProcessController
         End Try
 
         '***** Anlagen übernehmen *****
-        Dim objAtt As Outlook.Attachment
         Dim MyTempDir As String = System.IO.Path.GetTempPath
-        Attachments_ = New List(Of cAttachment)
-        embeddedImages_ = New List(Of cEmbeddedImage)
+        processAttachments = New List(Of cAttachment)
+        processEmbeddedImages = New List(Of cEmbeddedImage)
 
         'Prüfen, ob die Mail selbst als Anlage angefügt werden soll
         Try
@@ -72,18 +71,18 @@ Public Class ProcessController
 
 
                 Dim attMail As New cAttachment
-                Dim datenbereinigung As String = ""
+                Dim fileName As String = ""
                 ' The file name is the current time with ':', '.', spaces and '/' removed.
-                datenbereinigung = Replace(Replace(Replace(Replace(Now.ToString, ":", ""), ".", ""), " ", ""), "/", "")
+                fileName = Replace(Replace(Replace(Replace(Now.ToString, ":", ""), ".", ""), " ", ""), "/", "")
 
                 ' Saved in MSG format so the whole message is attached and can be read back as
                 ' Base64.
-                objMail.SaveAs(MyTempDir + datenbereinigung + ".msg", OlSaveAsType.olMSG)
-                attMail.content = ToolsController.ConvertFileToBase64(MyTempDir + datenbereinigung + ".msg")
-                attMail.mimeType = ToolsController.GetMimeType(MyTempDir + datenbereinigung + ".msg")
+                objMail.SaveAs(MyTempDir + fileName + ".msg", OlSaveAsType.olMSG)
+                attMail.content = ToolsController.ConvertFileToBase64(MyTempDir + fileName + ".msg")
+                attMail.mimeType = ToolsController.GetMimeType(MyTempDir + fileName + ".msg")
                 attMail.name = objMail.Subject & ".msg"
-                Attachments_.Add(attMail)
-                System.IO.File.Delete(MyTempDir + datenbereinigung + ".msg")
+                processAttachments.Add(attMail)
+                System.IO.File.Delete(MyTempDir + fileName + ".msg")
 
 
             End If
@@ -99,27 +98,26 @@ Public Class ProcessController
             cidTemp = ""
             Dim att As New cAttachment
             Dim img As New cEmbeddedImage
-            objAtt = mailAtt
             'Prüfen, ob Ein Bild in der Mail ist und versuchen die contentID zu setzen
             Try
                 cidTemp = mailAtt.PropertyAccessor.GetProperty("http://schemas.microsoft.com/mapi/proptag/0x3712001F")
             Catch ex As Exception
             End Try
             ' Throws for names that leave the temp directory, which aborts the whole call.
-            Dim tempFile As String = TempFilePath(MyTempDir, objAtt.FileName)
-            objAtt.SaveAsFile(tempFile)
+            Dim tempFile As String = TempFilePath(MyTempDir, mailAtt.FileName)
+            mailAtt.SaveAsFile(tempFile)
             ' Counts as inline only when a content ID exists and the body text contains it.
             ' Everything else is a regular attachment.
             If res.comment.Contains(cidTemp) = True And cidTemp <> "" Then
                 img.cid = "cid:" + cidTemp
                 img.content = ToolsController.ConvertFileToBase64(tempFile) 'für neues Add 1.3
-                img.mimeType = ToolsController.GetMimeType(objAtt.FileName)
-                embeddedImages_.Add(img)
+                img.mimeType = ToolsController.GetMimeType(mailAtt.FileName)
+                processEmbeddedImages.Add(img)
             Else
                 att.content = ToolsController.ConvertFileToBase64(tempFile) 'für neues Add 1.3
-                att.mimeType = ToolsController.GetMimeType(objAtt.FileName)
-                att.name = objAtt.FileName
-                Attachments_.Add(att)
+                att.mimeType = ToolsController.GetMimeType(mailAtt.FileName)
+                att.name = mailAtt.FileName
+                processAttachments.Add(att)
             End If
             ' A failed delete must not stop the loop over the remaining attachments.
             Try
@@ -128,8 +126,8 @@ Public Class ProcessController
 
             End Try
         Next
-        res.attachments = Attachments_
-        res.embeddedImages = embeddedImages_
+        res.attachments = processAttachments
+        res.embeddedImages = processEmbeddedImages
         res.subject = objMail.Subject
         res.token = token
         Return res
