@@ -17,12 +17,6 @@ Public Class ToolsController
         Dim exekt As String = "cid:" + filename + "(.*?)@([^""]*)"
         Dim idx As String = "cid:(.*?)([^""]*)"
 
-        Dim rgx As Regex = New Regex(exekt)
-        Dim rgx2 As Regex = New Regex(idx)
-
-        Dim match As String = rgx.Match(html).Groups(2).Value
-        Dim idxmatch As String = rgx2.Match(html).Groups(2).Value
-
         coll = Regex.Matches(html, exekt)
         indexcoll = Regex.Matches(html, idx)
 
@@ -117,14 +111,14 @@ Public Class ToolsController
     Public Shared Function RemoveHTML(ByVal Text As String) As String
         'Methode : Such mit Regex nach HTML Tagdefinitionen, entferne komplette Treffer
         '<\\br> ist kein br tag! also nicht durch htmldecode übrsetzen!
-        Text = Text.Replace("<\br>", Chr(13) + Chr(10))
+        Text = Text.Replace("<\br>", ControlChars.CrLf)
         ' Line breaks are inserted before tag removal, which would otherwise delete these tags
         ' without a trace.
-        Text = Text.Replace("<br>", Chr(13) + Chr(10))
-        Text = Text.Replace("&nbsp;", Chr(13) + Chr(10))
+        Text = Text.Replace("<br>", ControlChars.CrLf)
+        Text = Text.Replace("&nbsp;", ControlChars.CrLf)
         'nbsp; was die hölle ist..
-        Text = Text.Replace("</p>", Chr(13) + Chr(10))
-        Text = Text.Replace("<\br>", Chr(13) + Chr(10))
+        Text = Text.Replace("</p>", ControlChars.CrLf)
+        Text = Text.Replace("<\br>", ControlChars.CrLf)
         ' The greedy <.*> removes everything from the first "<" to the last ">" on a line, text
         ' between tags included. "." does not cross line breaks. Decoding runs only after this, so
         ' an encoded &lt;tag&gt; survives as text.
@@ -172,14 +166,13 @@ Public Class ToolsController
     Public Shared Function getText4(html As String) As String
 
         'tag br gegen Zeilenumbruch tauschen
-        html = html.Replace("</p>", Chr(13) + Chr(10))
-        html = html.Replace("<br>", Chr(13) + Chr(10))
-        html = html.Replace("</br>", Chr(13) + Chr(10))
+        html = html.Replace("</p>", ControlChars.CrLf)
+        html = html.Replace("<br>", ControlChars.CrLf)
+        html = html.Replace("</br>", ControlChars.CrLf)
         'Alles bis hinter </head> löschen
-        Dim source As String = Regex.Replace(html, "<html(.*\n)*</head>", "")
+        Dim temp As String = Regex.Replace(html, "<html(.*\n)*</head>", "")
         'CssStyles löschen
         'Unerwünschte Steuerungszeichen löschen
-        Dim temp As String = source
 
         temp = Regex.Replace(temp, "<style(.|\n)*?</style>", "")
         temp = Regex.Replace(temp, "BLOCKQUOTE(.|\n)*?}", "")
@@ -204,11 +197,11 @@ Public Class ToolsController
 
     Public Shared Function StripTags(html As String) As String
         'tag br gegen Zeilenumbruch tauschen
-        html = html.Replace("</p>", Chr(13) + Chr(10))
-        html = html.Replace("<br>", Chr(13) + Chr(10))
-        html = html.Replace("</br>", Chr(13) + Chr(10))
+        html = html.Replace("</p>", ControlChars.CrLf)
+        html = html.Replace("<br>", ControlChars.CrLf)
+        html = html.Replace("</br>", ControlChars.CrLf)
         ' Each table row ends in a line break, so every row comes out on its own line.
-        html = html.Replace("</tr>", Chr(13) + Chr(10))
+        html = html.Replace("</tr>", ControlChars.CrLf)
         'Alles bis hinter </body> löschen
         html = Regex.Replace(html, "<html. body>", "")
         html = Regex.Replace(html, "<style.*?style>", "")
@@ -237,16 +230,15 @@ Public Class ToolsController
     Public Shared Function getText5(html As String) As String
 
         'tag br gegen Zeilenumbruch tauschen
-        html = html.Replace("</p>", Chr(13) + Chr(10))
-        html = html.Replace("<br>", Chr(13) + Chr(10))
-        html = html.Replace("</br>", Chr(13) + Chr(10))
+        html = html.Replace("</p>", ControlChars.CrLf)
+        html = html.Replace("<br>", ControlChars.CrLf)
+        html = html.Replace("</br>", ControlChars.CrLf)
         'Alles bis hinter </head> löschen
-        Dim source As String = Regex.Replace(html, "(?s).+</head>", "")
+        Dim temp As String = Regex.Replace(html, "(?s).+</head>", "")
         'CssStyles löschen
         'Unerwünschte Steuerungszeichen löschen
-        Dim temp As String = source
 
-        ' source starts after the last "</head>" because (?s).+ is greedy and crosses lines.
+        ' temp starts after the last "</head>" because (?s).+ is greedy and crosses lines.
         ' Without "</head>" the input stays whole.
         temp = Regex.Replace(temp, "<style(.|\n)*?</style>", "")
         temp = Regex.Replace(temp, "BLOCKQUOTE(.|\n)*?}", "")
@@ -272,18 +264,17 @@ Public Class ToolsController
     Public Shared Function getText6(html As String) As String
 
         'tag br gegen Zeilenumbruch tauschen
-        html = html.Replace("</p>", Chr(13) + Chr(10))
-        html = html.Replace("<br>", Chr(13) + Chr(10))
-        html = html.Replace("</br>", Chr(13) + Chr(10))
+        html = html.Replace("</p>", ControlChars.CrLf)
+        html = html.Replace("<br>", ControlChars.CrLf)
+        html = html.Replace("</br>", ControlChars.CrLf)
         'Alles bis hinter </head> löschen
         Dim headEnd As Integer = html.IndexOf("</head>")
         ' 7 is the length of "</head>", so only text after the tag is kept: "<head></head>Hi"
         ' gives headEnd 6 and "Hi". The search is case-sensitive, so "</HEAD>" keeps the whole
         ' input.
-        Dim source As String = If(headEnd >= 0, html.Substring(headEnd + 7), html)
+        Dim temp As String = If(headEnd >= 0, html.Substring(headEnd + 7), html)
         'CssStyles löschen
         'Unerwünschte Steuerungszeichen löschen
-        Dim temp As String = source
 
         temp = Regex.Replace(temp, "<style(.|\n)*?</style>", "")
         temp = Regex.Replace(temp, "BLOCKQUOTE(.|\n)*?}", "")
