@@ -10,54 +10,54 @@ Public Class Einstellungen
         ' A missing key or value makes ToString throw, which stops loading at that point. Controls
         ' after it keep their designer defaults, so the order of these reads matters.
         Try
-            Dim URL As String = (Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("URL").ToString())
+            Dim URL As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("URL").ToString()
             tfURL.Text = URL
             Dim token As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("Token").ToString()
             tfToken.Text = token
-            Dim date1 As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("Ablaufdatum").ToString()
-            tfDate.Text = date1
+            Dim ablaufdatum As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("Ablaufdatum").ToString()
+            tfDate.Text = ablaufdatum
             Dim mail As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMail").ToString()
             tbMail.Text = mail
             Dim ssl As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("SSL").ToString()
             ' The comparison ignores case to match Boolean.ToString output. Any other text,
             ' including an empty string, leaves the box unchecked.
-            If ssl.ToString.ToUpper = "TRUE" Then
+            If ssl.ToUpper = "TRUE" Then
                 cbSSL.Checked = True
             Else
                 cbSSL.Checked = False
             End If
             Dim vertrieb As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("ModVertrieb").ToString()
-            If vertrieb.ToString.ToUpper = "TRUE" Then
+            If vertrieb.ToUpper = "TRUE" Then
                 cbModVertrieb.Checked = True
             Else
                 cbModVertrieb.Checked = False
             End If
             Dim vorgangsmailadresse As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMVorgang").ToString()
-            If vorgangsmailadresse.ToString.ToUpper = "TRUE" Then
+            If vorgangsmailadresse.ToUpper = "TRUE" Then
                 cbVorgangsMailadresse.Checked = True
             Else
                 cbVorgangsMailadresse.Checked = False
             End If
             Dim ticketmailadresse As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMTicket").ToString()
-            If ticketmailadresse.ToString.ToUpper = "TRUE" Then
+            If ticketmailadresse.ToUpper = "TRUE" Then
                 cbTicketMailadresse.Checked = True
             Else
                 cbTicketMailadresse.Checked = False
             End If
             Dim anfuegen As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMAnfuegen").ToString()
-            If anfuegen.ToString.ToUpper = "TRUE" Then
+            If anfuegen.ToUpper = "TRUE" Then
                 cbMailAnfuegen.Checked = True
             Else
                 cbMailAnfuegen.Checked = False
             End If
-            Dim header As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMHeaderTicket").ToString()
-            If header.ToString.ToUpper = "TRUE" Then
+            Dim headerTicket As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMHeaderTicket").ToString()
+            If headerTicket.ToUpper = "TRUE" Then
                 cbHeaderTickets.Checked = True
             Else
                 cbHeaderTickets.Checked = False
             End If
-            Dim header2 As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMHeaderVorgang").ToString()
-            If header2.ToString.ToUpper = "TRUE" Then
+            Dim headerVorgang As String = Registry.CurrentUser.OpenSubKey("SOFTWARE").OpenSubKey("SCORE").GetValue("EMHeaderVorgang").ToString()
+            If headerVorgang.ToUpper = "TRUE" Then
                 cbHeaderVorgang.Checked = True
             Else
                 cbHeaderVorgang.Checked = False

@@ -23,7 +23,7 @@ Public Class Login
 
     Private Sub tfPasswort_KeyDown(sender As Object, e As KeyEventArgs) Handles tfPasswort.KeyDown
         ' Enter in the password box submits the same way OK does.
-        If e.KeyValue = "13" Then
+        If e.KeyValue = Keys.Enter Then
             user = tfUser.Text
             passwort = tfPasswort.Text
             Me.Close()
