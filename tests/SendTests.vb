@@ -82,6 +82,21 @@ Public Class SendTests
         Assert.Equal(before, Server.Records.Count)
         Assert.Equal("", Stored("Ablaufdatum"))
     End Sub
+
+    <Fact>
+    Public Sub EnterInPasswordBoxConfirmsLogin()
+        Dim form As New Login()
+        form.Show()
+        Dialogs.Find(form, "tfUser").Text = "bert"
+        Dim password As Control = Dialogs.Find(form, "tfPasswort")
+        password.Text = "enter"
+        Dim keyDown = GetType(Control).GetMethod("OnKeyDown", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
+        keyDown.Invoke(password, {New KeyEventArgs(Keys.A)})
+        Assert.True(form.Visible)
+        keyDown.Invoke(password, {New KeyEventArgs(Keys.Enter)})
+        Assert.False(form.Visible)
+        Assert.Equal({"bert", "enter"}, {Login.user, Login.passwort})
+    End Sub
 End Class
 
 Public Class RuleTests
